@@ -1,0 +1,38 @@
+Public Class frmNotReadyToShip
+    Public soID As String
+    Public soNM As String
+    Public loc As String
+
+    Private Sub frmNotReadyToShip_Load(sender As Object, e As System.EventArgs) Handles Me.Load
+        Me.Text += $" for {soNM}"
+        Dim soData(,) As String = mDataSQL.dbGetSalesOrders(soID)
+        For p = 0 To UBound(soData)
+            Dim saData(,) As String = mDataSQL.dbGetSubAssemblies(soData(p, 0))
+            For z = 0 To UBound(saData)
+                Dim itm As New ListViewItem(saData(z, 0))
+                itm.SubItems.Add(saData(z, 8))
+                itm.SubItems.Add(saData(z, 1))
+                ' Location codes read as a two-character branch part then a two-character
+                ' location; "00" in front means the item sits at that location, anything else
+                ' means in transit.
+                Dim ShpLoc As String = "00" & loc
+                Dim ItmLoc As String = _Right(saData(z, 11), 2)
+                Dim ItmBranch As String = _Left(saData(z, 11), 2)
+                Dim stat As String = "Ready"
+                ' Build state is tested first, so an unbuilt item shows "Not Built" wherever it
+                ' is.
+                If saData(z, 10) <> 1 Then
+                    stat = "Not Built"
+                ElseIf saData(z, 11) <> ShpLoc Then
+                    If ItmBranch = "00" Then
+                        stat = $"Item at Branch {ItmLoc}"
+                    Else
+                        stat = $"In Transit from {ItmBranch} to {ItmLoc}"
+                    End If
+                End If
+                itm.SubItems.Add(stat)
+                LV1.Items.Add(itm)
+            Next
+        Next
+    End Sub
+End Class

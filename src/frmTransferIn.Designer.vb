@@ -1,0 +1,269 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmTransferIn
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.mnuRemove = New System.Windows.Forms.ToolStripMenuItem()
+        Me.lblProgress = New System.Windows.Forms.Label()
+        Me.lblSB = New System.Windows.Forms.Label()
+        Me.txtScan = New System.Windows.Forms.TextBox()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.btnSubmit = New System.Windows.Forms.Button()
+        Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.Popup = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.ColumnHeader10 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ColumnHeader8 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ColumnHeader7 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ColumnHeader6 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.btnLV1_Clear = New System.Windows.Forms.Button()
+        Me.LV1 = New System.Windows.Forms.ListView()
+        Me.ColumnHeader9 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.cmbLocation = New System.Windows.Forms.ComboBox()
+        Me.cmbDestination = New System.Windows.Forms.ComboBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.lblScan = New System.Windows.Forms.Label()
+        Me.Popup.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'mnuRemove
+        '
+        Me.mnuRemove.Name = "mnuRemove"
+        Me.mnuRemove.Size = New System.Drawing.Size(167, 24)
+        Me.mnuRemove.Text = "Remove Scan"
+        '
+        'lblProgress
+        '
+        Me.lblProgress.AutoSize = True
+        Me.lblProgress.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblProgress.Location = New System.Drawing.Point(8, 686)
+        Me.lblProgress.Name = "lblProgress"
+        Me.lblProgress.Size = New System.Drawing.Size(85, 24)
+        Me.lblProgress.TabIndex = 38
+        Me.lblProgress.Text = "Progress"
+        '
+        'lblSB
+        '
+        Me.lblSB.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblSB.Font = New System.Drawing.Font("Microsoft Sans Serif", 16.2!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblSB.Location = New System.Drawing.Point(1174, 15)
+        Me.lblSB.Name = "lblSB"
+        Me.lblSB.RightToLeft = System.Windows.Forms.RightToLeft.Yes
+        Me.lblSB.Size = New System.Drawing.Size(87, 32)
+        Me.lblSB.TabIndex = 37
+        Me.lblSB.Text = "Prod"
+        Me.lblSB.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'txtScan
+        '
+        Me.txtScan.Font = New System.Drawing.Font("Microsoft Sans Serif", 16.2!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtScan.Location = New System.Drawing.Point(112, 84)
+        Me.txtScan.Multiline = True
+        Me.txtScan.Name = "txtScan"
+        Me.txtScan.Size = New System.Drawing.Size(295, 39)
+        Me.txtScan.TabIndex = 2
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Font = New System.Drawing.Font("Microsoft Sans Serif", 16.2!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label3.Location = New System.Drawing.Point(20, 85)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(87, 32)
+        Me.Label3.TabIndex = 33
+        Me.Label3.Text = "Scan "
+        '
+        'btnSubmit
+        '
+        Me.btnSubmit.Font = New System.Drawing.Font("Microsoft Sans Serif", 16.2!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnSubmit.Location = New System.Drawing.Point(1099, 623)
+        Me.btnSubmit.Name = "btnSubmit"
+        Me.btnSubmit.Size = New System.Drawing.Size(142, 50)
+        Me.btnSubmit.TabIndex = 4
+        Me.btnSubmit.Text = "Submit"
+        Me.btnSubmit.UseVisualStyleBackColor = True
+        '
+        'ColumnHeader1
+        '
+        Me.ColumnHeader1.Text = "Scan"
+        Me.ColumnHeader1.Width = 80
+        '
+        'Popup
+        '
+        Me.Popup.ImageScalingSize = New System.Drawing.Size(20, 20)
+        Me.Popup.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuRemove})
+        Me.Popup.Name = "Popup"
+        Me.Popup.Size = New System.Drawing.Size(168, 28)
+        '
+        'ColumnHeader10
+        '
+        Me.ColumnHeader10.Text = "Qty"
+        Me.ColumnHeader10.Width = 80
+        '
+        'ColumnHeader8
+        '
+        Me.ColumnHeader8.Text = "TransferOrder"
+        Me.ColumnHeader8.Width = 200
+        '
+        'ColumnHeader7
+        '
+        Me.ColumnHeader7.Text = "A_nsid"
+        Me.ColumnHeader7.Width = 150
+        '
+        'ColumnHeader6
+        '
+        Me.ColumnHeader6.Text = "Assembly"
+        Me.ColumnHeader6.Width = 400
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Font = New System.Drawing.Font("Microsoft Sans Serif", 19.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label4.Location = New System.Drawing.Point(5, 15)
+        Me.Label4.Margin = New System.Windows.Forms.Padding(7, 0, 7, 0)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(305, 38)
+        Me.Label4.TabIndex = 30
+        Me.Label4.Text = "Production Location"
+        '
+        'btnLV1_Clear
+        '
+        Me.btnLV1_Clear.Font = New System.Drawing.Font("Microsoft Sans Serif", 13.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnLV1_Clear.Location = New System.Drawing.Point(1148, 97)
+        Me.btnLV1_Clear.Name = "btnLV1_Clear"
+        Me.btnLV1_Clear.Size = New System.Drawing.Size(85, 42)
+        Me.btnLV1_Clear.TabIndex = 5
+        Me.btnLV1_Clear.TabStop = False
+        Me.btnLV1_Clear.Text = "Clear"
+        Me.btnLV1_Clear.UseVisualStyleBackColor = True
+        '
+        'LV1
+        '
+        Me.LV1.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader6, Me.ColumnHeader7, Me.ColumnHeader8, Me.ColumnHeader9, Me.ColumnHeader10, Me.ColumnHeader1})
+        Me.LV1.Font = New System.Drawing.Font("Microsoft Sans Serif", 16.2!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LV1.FullRowSelect = True
+        Me.LV1.Location = New System.Drawing.Point(12, 146)
+        Me.LV1.Name = "LV1"
+        Me.LV1.Size = New System.Drawing.Size(1081, 527)
+        Me.LV1.TabIndex = 3
+        Me.LV1.UseCompatibleStateImageBehavior = False
+        Me.LV1.View = System.Windows.Forms.View.Details
+        '
+        'ColumnHeader9
+        '
+        Me.ColumnHeader9.Text = "T_nsid"
+        Me.ColumnHeader9.Width = 150
+        '
+        'cmbLocation
+        '
+        Me.cmbLocation.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbLocation.Font = New System.Drawing.Font("Microsoft Sans Serif", 19.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbLocation.FormattingEnabled = True
+        Me.cmbLocation.Items.AddRange(New Object() {"16 NC Tempering", "11 PO Tempering", "", "01 SR Production", "06 NC Production"})
+        Me.cmbLocation.Location = New System.Drawing.Point(308, 12)
+        Me.cmbLocation.Margin = New System.Windows.Forms.Padding(7)
+        Me.cmbLocation.Name = "cmbLocation"
+        Me.cmbLocation.Size = New System.Drawing.Size(254, 46)
+        Me.cmbLocation.TabIndex = 0
+        '
+        'cmbDestination
+        '
+        Me.cmbDestination.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbDestination.Font = New System.Drawing.Font("Microsoft Sans Serif", 19.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbDestination.FormattingEnabled = True
+        Me.cmbDestination.Items.AddRange(New Object() {"01 SR Production", "06 NC Production", "07 PO Production", "", "03 GA Distribution", "04 TN Distribution"})
+        Me.cmbDestination.Location = New System.Drawing.Point(634, 12)
+        Me.cmbDestination.Margin = New System.Windows.Forms.Padding(7)
+        Me.cmbDestination.Name = "cmbDestination"
+        Me.cmbDestination.Size = New System.Drawing.Size(254, 46)
+        Me.cmbDestination.TabIndex = 1
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 19.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Location = New System.Drawing.Point(576, 15)
+        Me.Label1.Margin = New System.Windows.Forms.Padding(7, 0, 7, 0)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(44, 38)
+        Me.Label1.TabIndex = 41
+        Me.Label1.Text = "to"
+        '
+        'lblScan
+        '
+        Me.lblScan.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblScan.AutoSize = True
+        Me.lblScan.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.8!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblScan.ForeColor = System.Drawing.Color.Red
+        Me.lblScan.Location = New System.Drawing.Point(707, 119)
+        Me.lblScan.Name = "lblScan"
+        Me.lblScan.Size = New System.Drawing.Size(386, 24)
+        Me.lblScan.TabIndex = 42
+        Me.lblScan.Text = "Qty Must be Scanned Complete or Left 0"
+        '
+        'frmTransferIn2
+        '
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit
+        Me.ClientSize = New System.Drawing.Size(1267, 723)
+        Me.Controls.Add(Me.lblScan)
+        Me.Controls.Add(Me.cmbLocation)
+        Me.Controls.Add(Me.cmbDestination)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.lblProgress)
+        Me.Controls.Add(Me.lblSB)
+        Me.Controls.Add(Me.txtScan)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.btnSubmit)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.btnLV1_Clear)
+        Me.Controls.Add(Me.LV1)
+        Me.Name = "frmTransferIn2"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Transfer In - take2"
+        Me.Popup.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+    Friend WithEvents mnuRemove As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblProgress As System.Windows.Forms.Label
+    Friend WithEvents lblSB As System.Windows.Forms.Label
+    Friend WithEvents txtScan As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents btnSubmit As System.Windows.Forms.Button
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents Popup As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ColumnHeader10 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader8 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents btnLV1_Clear As System.Windows.Forms.Button
+    Friend WithEvents LV1 As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader9 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cmbLocation As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbDestination As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblScan As System.Windows.Forms.Label
+End Class

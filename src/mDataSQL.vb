@@ -52,7 +52,7 @@ Module mDataSQL
     Public DevColor As Color = Color.PeachPuff
 
     ' Development 48030  Live 1433 
-    Private serverIP As String = "sql.plant.example"
+    Private serverIP As String = If(Configuration.ConfigurationManager.AppSettings("serverIP"), "sql.plant.example")
 
     Private Con As SqlConnection
     Private Cmd As SqlCommand

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class Form1
+Partial Class frmImageReview
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -151,7 +151,7 @@ Partial Class Form1
         Me.TextBox1.Size = New System.Drawing.Size(550, 137)
         Me.TextBox1.TabIndex = 11
         '
-        'Form1
+        'frmImageReview
         '
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit
         Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
@@ -168,7 +168,7 @@ Partial Class Form1
         Me.Controls.Add(Me.PB2)
         Me.Controls.Add(Me.btnOpen)
         Me.Controls.Add(Me.pb1)
-        Me.Name = "Form1"
+        Me.Name = "frmImageReview"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "upload inspection image"
         CType(Me.pb1, System.ComponentModel.ISupportInitialize).EndInit()

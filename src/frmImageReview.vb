@@ -1,16 +1,16 @@
-Public Class Form1
+Public Class frmImageReview
     Dim PicW As Single
     Dim rect As Rectangle
     Dim STxy, EDxy As PointF
     Dim mDown As Boolean = False
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmImageReview_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' functions to execute at program start
         PicW = 500 '  initial load width
     End Sub
 
 
-    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub frmImageReview_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
     End Sub
 

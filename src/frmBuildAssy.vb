@@ -1,0 +1,3 @@
+Public Class frmBuildAssy
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmStatus
+
+End Class

@@ -1,0 +1,3 @@
+Public Class frmUnBuildAssy
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmUnShip_SO
+    Inherits System.Windows.Forms.Form
+End Class

@@ -140,7 +140,7 @@ Partial Class frmImageReview
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(92, 30)
         Me.Button2.TabIndex = 10
-        Me.Button2.Text = "Button2"
+        Me.Button2.Text = "Upload"
         Me.Button2.UseVisualStyleBackColor = True
         '
         'TextBox1

@@ -123,6 +123,19 @@ Public Class frmImageReview
     End Function
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        Dim img As Image = If(PB2.Image, pb1.Image)
+        If img Is Nothing Then Return
 
+        Dim Serial As String = InputBox("Enter Serial Number", "Upload Image")
+        If Serial = "" OrElse dbValidSerial(Serial) = "" Then
+            MsgBox("Serial Number Not Found : " & Serial, MsgBoxStyle.Critical, "Upload Image")
+            Return
+        End If
+
+        ' The cropped image when there is one, else the whole picture, numbered after the
+        ' serial's earlier shop floor images.
+        Dim fname As String = tmpPath & Serial & "_ShopFloorImage" & (dbl(dbCountShopImages(Serial)) + 1) & ".jpg"
+        img.Save(fname, Imaging.ImageFormat.Jpeg)
+        dbInsertAttachment(Serial, fname)
     End Sub
 End Class

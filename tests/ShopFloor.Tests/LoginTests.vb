@@ -1,0 +1,89 @@
+' Log in, log out and the Transactions report, through frmLogin and frmMain against the SQL Server stand-in.
+Public Class LoginTests
+
+    <Fact>
+    Public Sub LoginOpensMainAndClosingMainLogsOut()
+        Harness.Login()
+        Dim sessionWhileOpen As String = Nothing, roleWhileOpen As String = Nothing
+        Ui.Run(Sub()
+                   AddHandler Global.ShopFloor.My.MyProject.Forms.frmMain.Shown,
+                       Sub(s, e)
+                           sessionWhileOpen = Scalar("SELECT sessionid2 FROM tbl_users WHERE user_name = @p0", UserName)
+                           roleWhileOpen = MyUser(UserData.Role)
+                           CType(s, Form).Close()
+                       End Sub
+                   Dim login As frmLogin = Global.ShopFloor.My.MyProject.Forms.frmLogin
+                   Open(login)
+                   login.txtUser.Text = UserName
+                   login.txtPassword.Text = Password
+                   login.btnLogin.PerformClick()
+               End Sub)
+        Assert.Equal(SessionID.ToString(), sessionWhileOpen)
+        Assert.Equal("1", roleWhileOpen)
+        Assert.Equal("0", Scalar("SELECT sessionid2 FROM tbl_users WHERE user_name = @p0", UserName))
+        Assert.NotEqual("", Scalar("SELECT last_login FROM tbl_users WHERE user_name = @p0", UserName))
+    End Sub
+
+    <Fact>
+    Public Sub WrongPasswordAndDisabledRoleAreRefused()
+        Harness.Login()
+        Exec("INSERT INTO tbl_users (number, user_name, passhash, full_name, role, sessionid2) VALUES (2, 'gone', HASHBYTES('SHA2_512', 'pw'), 'Gone', 99, 0)")
+        Dim shown As Boolean = False
+        Ui.Run(Sub()
+                   AddHandler Global.ShopFloor.My.MyProject.Forms.frmMain.Shown, Sub(s, e) shown = True
+                   Dim login As New frmLogin
+                   Open(login)
+                   login.txtUser.Text = UserName
+                   login.txtPassword.Text = "wrong"
+                   login.btnLogin.PerformClick()
+                   login.txtUser.Text = "gone"
+                   login.txtPassword.Text = "pw"
+                   login.btnLogin.PerformClick()
+                   login.Dispose()
+                   Global.ShopFloor.My.MyProject.Forms.frmMain.Dispose()
+               End Sub)
+        Assert.False(shown)
+        Assert.Equal({"Invalid user name or password", "This user is disabled"}, Ui.Messages.ToArray())
+        Assert.Equal("0", Scalar("SELECT sessionid2 FROM tbl_users WHERE user_name = 'gone'"))
+    End Sub
+
+    <Fact>
+    Public Sub TransactionReportWritesTheSerialsRows()
+        Harness.Login()
+        Dim name As String = AddAssembly("01", "16")
+        Dim serial As String = Scalar("SELECT serial FROM tbl_trans_log WHERE item_code = @p0", name)
+        Dim csv As String = tmpPath & "Transaction Report.csv"
+        Ui.Run(Sub()
+                   Dim main As New frmMain
+                   Open(main)
+                   Ui.Answers.Enqueue(serial)
+                   Try
+                       main.btnTransactions.PerformClick()
+                   Catch ex As Exception
+                       ' Opening the CSV needs a desktop opener, which this machine lacks.
+                   End Try
+                   Dim lines As String() = IO.File.ReadAllLines(csv)
+                   Assert.Equal("Serial,item,trn,bld at,shp at,nsid,nsmn,tm,qty,typ,done,loc,Rack,User", lines(0))
+                   Assert.Equal(3, lines.Count(Function(l) l.StartsWith("=""" & serial & """,=""" & name & """,")))
+                   Assert.StartsWith("Created By:,Test User,", lines.Last())
+                   main.Dispose()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StandInTranslatesTopAndParameterCase()
+        Harness.Login()
+        Dim tag As String = "PART" & NextId()
+        For i As Integer = 1 To 20
+            Exec("INSERT INTO tbl_heavy_parts (internalId, itemId, description, OldDesc) VALUES (@p0, @p1, 'glass', @p1)", i, tag & "-" & i.ToString("00"))
+        Next
+        Dim found(,) As String = dbSearchItems(tag)
+        Assert.Equal(15, found.GetLength(0))
+        Assert.Equal(tag & "-01", found(0, 1))
+
+        ' dbUpdateTransaction names @Loc in its SQL and @loc in its parameter.
+        Dim name As String = AddAssembly("01", "16")
+        dbUpdateTransaction(IdOf(name, "A"), "0001", "1")
+        Assert.Equal("0001|1", Scalar("SELECT location || '|' || qty_done FROM tbl_trans_log WHERE item_code = @p0 AND tran_type = 'A'", name))
+    End Sub
+End Class

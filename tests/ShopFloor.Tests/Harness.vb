@@ -97,6 +97,12 @@ Public Module Harness
         Return name
     End Function
 
+    ''' <summary>Builds the assembly at its plant through mNetSuite, as Build Assemblies does (on the UI thread).</summary>
+    Public Sub Build(name As String)
+        Dim a(,) As String = dbGetAssembly(name)
+        BuildWorkOrder(name, a(0, Trn.nsid), "00" & a(0, Trn.buildAt), IdOf(name, "W"), a(0, Trn.qty), dbGetWorkOrder(name))
+    End Sub
+
     Public Function IdOf(name As String, type As String) As String
         Return Scalar("SELECT nsid FROM tbl_trans_log WHERE item_code = @p0 AND tran_type = @p1", name, type)
     End Function
@@ -105,8 +111,14 @@ Public Module Harness
 
     ''' <summary>Shows a form as its caller would and lets its Load and Shown run.</summary>
     Public Sub Open(frm As Form)
+        Dim shown As Boolean = False
+        AddHandler frm.Shown, Sub() shown = True
         frm.Show()
-        Application.DoEvents()
+        Dim until As Date = Now.AddSeconds(10)
+        While Not shown AndAlso Now < until
+            Application.DoEvents()
+            Thread.Sleep(10)
+        End While
     End Sub
 
     Public Sub Scan(box As TextBox, code As String)

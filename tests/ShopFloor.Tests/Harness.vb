@@ -103,6 +103,22 @@ Public Module Harness
         BuildWorkOrder(name, a(0, Trn.nsid), "00" & a(0, Trn.buildAt), IdOf(name, "W"), a(0, Trn.qty), dbGetWorkOrder(name))
     End Sub
 
+    ''' <summary>
+    ''' A sales order with one configuration (tbl_config status 4) and one assembly to build and ship
+    ''' at plant, built there unless told not to (on the UI thread). Returns the order number.
+    ''' </summary>
+    Public Function AddSalesOrder(plant As String, Optional built As Boolean = True) As String
+        Dim cfg As Integer = NextId()
+        Dim soId As Integer = NextId() * 10
+        Exec("INSERT INTO tbl_config (id, product, status) VALUES (@p0, 'Door', 4)", cfg)
+        Exec("INSERT INTO tbl_trans_log (serial, item_code, tran_type, build_at, ship_at, nsid, ns_name, qty, item_type, qty_done, location)
+              VALUES (@p0, 'Door', 'S', @p1, @p1, @p2, @p3, 1, 'M', 0, '')", cfg, plant, soId, "SO" & soId)
+        PutRecord("salesOrder", New Record With {.internalId = soId.ToString(), .tranId = "SO" & soId})
+        Dim name As String = AddAssembly(plant, plant, serial:=cfg)
+        If built Then Build(name)
+        Return "SO" & soId
+    End Function
+
     Public Function IdOf(name As String, type As String) As String
         Return Scalar("SELECT nsid FROM tbl_trans_log WHERE item_code = @p0 AND tran_type = @p1", name, type)
     End Function

@@ -90,7 +90,10 @@ Public Class TransferTests
                    Dim first As New frmTransferOut
                    Open(first)
                    first.cmbLocation.SelectedItem = "06 NC Production"
-                   first.Close()
+                   ' Closing, as the user's close of the dialog raises it.
+                   GetType(Form).GetMethod("OnClosing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                       Invoke(first, {New ComponentModel.CancelEventArgs()})
+                   first.Dispose()
                    Dim second As New frmTransferIn
                    Open(second)
                    Assert.Equal("06 NC Production", second.cmbLocation.Text)

@@ -24,8 +24,8 @@ Public Class frmBuildAssy
     End Sub
 
     Private Sub txtScan_TextChanged(sender As Object, e As EventArgs) Handles txtScan.TextChanged
-        ' The scanner ends each code with CR LF; clearing the box raises TextChanged again without it.
-        If InStr(txtScan.Text, vbCrLf) > 0 Then
+        ' The scanner ends each code with a line break; clearing the box raises TextChanged again without it.
+        If InStr(txtScan.Text, vbLf) > 0 Then
             ScanItem()
             txtScan.Text = ""
             txtScan.Focus()

@@ -153,7 +153,7 @@ Public Class frmShip_Assy
     Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles txtScan.TextChanged
         ' txtScan is multiline so the scanner's Enter arrives as a newline; clearing the text
         ' fires this again without a newline, so nothing repeats.
-        If InStr(txtScan.Text, vbNewLine) > 0 Then
+        If InStr(txtScan.Text, vbLf) > 0 Then
             AddScan()
             txtScan.Text = ""
             txtScan.Focus()
@@ -167,7 +167,7 @@ Public Class frmShip_Assy
         ' unscanned item reports not found.
         If LV1.Items.Count = 0 Then Exit Sub
 
-        Dim mValue As String = txtScan.Text.Replace(vbNewLine, "").ToUpper
+        Dim mValue As String = txtScan.Text.Replace(vbNewLine, "").Replace(vbLf, "").ToUpper
         ' A numeric scan matches the A_nsid column; anything else must equal the name exactly
         ' after upper-casing, so names stored with lower case never match. An empty scan ends in
         ' "Assembly Not Found".

@@ -30,7 +30,7 @@ Public Class frmShip_SO
     End Function
 
     Private Sub txtScan_TextChanged(sender As Object, e As EventArgs) Handles txtScan.TextChanged
-        If InStr(txtScan.Text, vbCrLf) > 0 Then
+        If InStr(txtScan.Text, vbLf) > 0 Then
             ScanItem()
             txtScan.Text = ""
             txtScan.Focus()

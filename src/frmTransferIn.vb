@@ -87,7 +87,7 @@ Public Class frmTransferIn
 
         ' The scanner ends each code with CR LF, which reaches this multiline box as vbCrLf.
         ' Clearing the text fires this handler again, but with no vbCrLf it does nothing.
-        If InStr(txtScan.Text, vbCrLf) > 0 Then
+        If InStr(txtScan.Text, vbLf) > 0 Then
             ScanItem()
             txtScan.Text = ""
             txtScan.Focus()

@@ -97,7 +97,7 @@ Public Class frmTransferOut
     Private Sub txtScanTO_TextChanged(sender As Object, e As EventArgs) Handles txtScan.TextChanged
         ' The scanner ends each code with CR LF. Clearing the box raises TextChanged again, but
         ' without CR LF, so nothing is rescanned.
-        If InStr(txtScan.Text, vbCrLf) > 0 Then
+        If InStr(txtScan.Text, vbLf) > 0 Then
             ScanItem()
             txtScan.Text = ""
             txtScan.Focus()

@@ -23,7 +23,7 @@ Public Class frmUnShip_SO
     End Sub
 
     Private Sub txtScan_TextChanged(sender As Object, e As EventArgs) Handles txtScan.TextChanged
-        If InStr(txtScan.Text, vbCrLf) > 0 Then
+        If InStr(txtScan.Text, vbLf) > 0 Then
             ScanItem()
             txtScan.Text = ""
             txtNote.Focus()

@@ -138,7 +138,7 @@ Public Module Harness
     End Sub
 
     Public Sub Scan(box As TextBox, code As String)
-        box.Text = code & vbCrLf
+        box.Text = code & Environment.NewLine
         Application.DoEvents()
     End Sub
 

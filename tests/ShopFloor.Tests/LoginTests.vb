@@ -22,6 +22,7 @@ Public Class LoginTests
         Assert.Equal("1", roleWhileOpen)
         Assert.Equal("0", Scalar("SELECT sessionid2 FROM tbl_users WHERE user_name = @p0", UserName))
         Assert.NotEqual("", Scalar("SELECT last_login FROM tbl_users WHERE user_name = @p0", UserName))
+        Assert.Equal("Non-Deploy", Scalar("SELECT version2 FROM tbl_users WHERE user_name = @p0", UserName))
     End Sub
 
     <Fact>

@@ -27,7 +27,7 @@ Public Class NetSuiteService
     End Function
 
     ' The record's class name with a lower-case first letter is its RecordType name.
-    Private Shared Function TypeOf_(rec As Record) As String
+    Private Shared Function RecordTypeName(rec As Record) As String
         Dim n As String = rec.GetType().Name
         Return Char.ToLowerInvariant(n(0)) & n.Substring(1)
     End Function
@@ -89,7 +89,7 @@ Public Class NetSuiteService
         Dim counter As String = Path.Combine(StoreFolder(), "next-id")
         Dim id As Integer = If(File.Exists(counter), CInt(File.ReadAllText(counter)), 1000)
         File.WriteAllText(counter, (id + 1).ToString())
-        Dim type As String = TypeOf_(rec)
+        Dim type As String = RecordTypeName(rec)
         rec.internalId = id.ToString()
         rec.tranId = type & "-" & id
         Save(type, rec)
@@ -101,7 +101,7 @@ Public Class NetSuiteService
     Public Function update(rec As Record) As WriteResponse
         Dim err As Status = LoginFailure()
         If err IsNot Nothing Then Return New WriteResponse With {.status = err}
-        Dim type As String = TypeOf_(rec)
+        Dim type As String = RecordTypeName(rec)
         Dim stored As Record = Load(type, rec.internalId)
         If stored Is Nothing Then Return New WriteResponse With {.status = Missing(type, rec.internalId)}
         Dim wo As WorkOrder = TryCast(rec, WorkOrder), storedWo As WorkOrder = TryCast(stored, WorkOrder)

@@ -15,7 +15,7 @@ Public Class NetSuiteService
 
     Private Shared ReadOnly Serializer As New XmlSerializer(GetType(Record))
 
-    Public Shared Function StoreFolder() As String
+    Private Shared Function StoreFolder() As String
         Dim folder As String = Environment.GetEnvironmentVariable("NETSUITE_STORE")
         If String.IsNullOrEmpty(folder) Then folder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NetSuiteStore")
         Directory.CreateDirectory(folder)

@@ -108,51 +108,36 @@ Public Class TdsReader
         Return Encoding.Unicode.GetString(Take(2 * n))
     End Function
 
-    ' A parameter's TYPE_INFO and value, as SqlClient sends them.
+    ' A parameter's TYPE_INFO and value, for the types the program's parameters take:
+    ' NVARCHAR and VARBINARY, then INTN, FLTN and DATETIMN.
     Public Function Value() As Object
         Dim type As Integer = [Byte]()
+        If type = &HE7 OrElse type = &HA5 Then
+            Dim maxLen As Integer = [UShort]()
+            If type = &HE7 Then Take(5)
+            Dim raw As Byte()
+            If maxLen = &HFFFF Then
+                raw = Plp()
+            Else
+                Dim len As Integer = [UShort]()
+                raw = If(len = &HFFFF, Nothing, Take(len))
+            End If
+            If raw Is Nothing OrElse type = &HA5 Then Return raw
+            Return Encoding.Unicode.GetString(raw)
+        End If
+        [Byte]()
+        Dim size As Integer = [Byte]()
+        If size = 0 Then Return Nothing
+        Dim b As Byte() = Take(size)
         Select Case type
-            Case &HE7, &HA7, &HEF, &HAF, &HA5, &HAD
-                Dim maxLen As Integer = [UShort]()
-                If type <> &HA5 AndAlso type <> &HAD Then Take(5)
-                Dim raw As Byte()
-                If maxLen = &HFFFF Then
-                    raw = Plp()
-                Else
-                    Dim len As Integer = [UShort]()
-                    raw = If(len = &HFFFF, Nothing, Take(len))
-                End If
-                If raw Is Nothing Then Return Nothing
-                If type = &HA5 OrElse type = &HAD Then Return raw
-                If type = &HE7 OrElse type = &HEF Then Return Encoding.Unicode.GetString(raw)
-                Return Encoding.Latin1.GetString(raw)
-            Case &H6A, &H6C
-                [Byte]() : [Byte]()
-                Dim scale As Integer = [Byte]()
-                Dim len As Integer = [Byte]()
-                If len = 0 Then Return Nothing
-                Dim sign As Integer = [Byte]()
-                Dim mag As New Numerics.BigInteger(Take(len - 1), isUnsigned:=True)
-                Dim d As Double = CDbl(mag) / Math.Pow(10, scale)
-                Return If(sign = 1, d, -d)
+            Case &H6D : Return If(size = 4, CDbl(BitConverter.ToSingle(b, 0)), BitConverter.ToDouble(b, 0))
+            Case &H6F : Return New Date(1900, 1, 1).AddDays(BitConverter.ToInt32(b, 0)).AddMilliseconds(BitConverter.ToUInt32(b, 4) / 0.3)
             Case Else
-                [Byte]()
-                Dim len As Integer = [Byte]()
-                If len = 0 Then Return Nothing
-                Dim b As Byte() = Take(len)
-                Select Case type
-                    Case &H6D : Return If(len = 4, CDbl(BitConverter.ToSingle(b, 0)), BitConverter.ToDouble(b, 0))
-                    Case &H6F
-                        If len = 4 Then Return New Date(1900, 1, 1).AddDays(BitConverter.ToUInt16(b, 0)).AddMinutes(BitConverter.ToUInt16(b, 2))
-                        Return New Date(1900, 1, 1).AddDays(BitConverter.ToInt32(b, 0)).AddMilliseconds(BitConverter.ToUInt32(b, 4) / 0.3)
-                    Case &H68 : Return CLng(b(0))
-                    Case Else
-                        Select Case len
-                            Case 1 : Return CLng(b(0))
-                            Case 2 : Return CLng(BitConverter.ToInt16(b, 0))
-                            Case 4 : Return CLng(BitConverter.ToInt32(b, 0))
-                            Case Else : Return BitConverter.ToInt64(b, 0)
-                        End Select
+                Select Case size
+                    Case 1 : Return CLng(b(0))
+                    Case 2 : Return CLng(BitConverter.ToInt16(b, 0))
+                    Case 4 : Return CLng(BitConverter.ToInt32(b, 0))
+                    Case Else : Return BitConverter.ToInt64(b, 0)
                 End Select
         End Select
     End Function

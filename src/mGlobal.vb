@@ -152,10 +152,10 @@ Module mGlobal
                 sw.WriteLine("")
                 sw.WriteLine("Created By:," & MyUser(3) & "," & Now)
             End Using
+            If open Then System.Diagnostics.Process.Start(fname)
         Catch ex As Exception
             Call MsgBox(ex.Message)
         End Try
-        If open Then System.Diagnostics.Process.Start(fname)
     End Sub
     Public Sub _kill(file As String)
         Try

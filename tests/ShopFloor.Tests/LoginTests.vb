@@ -58,11 +58,8 @@ Public Class LoginTests
                    Dim main As New frmMain
                    Open(main)
                    Ui.Answers.Enqueue(serial)
-                   Try
-                       main.btnTransactions.PerformClick()
-                   Catch ex As Exception
-                       ' Opening the CSV needs a desktop opener, which this machine lacks.
-                   End Try
+                   main.btnTransactions.PerformClick()
+                   Assert.True(main.Visible AndAlso Not main.IsDisposed)
                    Dim lines As String() = IO.File.ReadAllLines(csv)
                    Assert.Equal("Serial,item,trn,bld at,shp at,nsid,nsmn,tm,qty,typ,done,loc,Rack,User", lines(0))
                    Assert.Equal(3, lines.Count(Function(l) l.StartsWith("=""" & serial & """,=""" & name & """,")))

@@ -51,7 +51,7 @@ Partial Class frmImageReview
         '
         'openD
         '
-        Me.openD.Filter = "Images|*.bmp;*.gif;*.ico;*.jpg;*.jpeg;*.png"""
+        Me.openD.Filter = "Images|*.bmp;*.gif;*.ico;*.jpg;*.jpeg;*.png"
         '
         'btnOpen
         '

@@ -31,6 +31,10 @@ Public Class frmImageReview
             Else
                 pb1.SizeMode = PictureBoxSizeMode.StretchImage
             End If
+            ' The earlier picture and its crop are released, so its file is no longer locked and
+            ' the crop of another picture is not uploaded with this one.
+            If pb1.Image IsNot Nothing Then pb1.Image.Dispose()
+            If PB2.Image IsNot Nothing Then PB2.Image.Dispose() : PB2.Image = Nothing
             pb1.Image = photo
             STxy = New PointF(0, 0)
             EDxy = New PointF(0, 0)
@@ -83,7 +87,7 @@ Public Class frmImageReview
     Private Sub pb1_MouseMove(sender As Object, e As MouseEventArgs) Handles pb1.MouseMove
         If mDown Then
             EDxy = e.Location
-            ' Refresh runs pb1_Paint, the only caller of getRect, so rect follows the drag.
+            ' Refresh runs pb1_Paint, which calls getRect, so rect follows the drag.
             Me.Refresh()
         End If
     End Sub
@@ -92,14 +96,18 @@ Public Class frmImageReview
         If mDown Then
             EDxy = e.Location
             mDown = False
-            ' A click without a drag gives a zero-size rect, and a zero-size Bitmap would throw.
-            If pb1.Image IsNot Nothing AndAlso Not rect.IsEmpty AndAlso (rect.Width <> 0 And rect.Height <> 0) Then
+            ' rect is taken from this press and release. A click without a drag gives a zero-size
+            ' rect, and a zero-size Bitmap would throw.
+            If pb1.Image IsNot Nothing AndAlso Not getRect().IsEmpty AndAlso (rect.Width <> 0 And rect.Height <> 0) Then
                 ' rect is in pb1 pixels, so the image is first resampled to the box size.
-                Dim bmS As Bitmap = New Bitmap(pb1.Image, pb1.Width, pb1.Height)
-                Dim bmT As Bitmap = New Bitmap(rect.Width, rect.Height)
-                Dim g As Graphics = Graphics.FromImage(bmT)
-                g.DrawImage(bmS, 0, 0, rect, GraphicsUnit.Pixel)
-                PB2.Image = bmT
+                Using bmS As Bitmap = New Bitmap(pb1.Image, pb1.Width, pb1.Height)
+                    Dim bmT As Bitmap = New Bitmap(rect.Width, rect.Height)
+                    Using g As Graphics = Graphics.FromImage(bmT)
+                        g.DrawImage(bmS, 0, 0, rect, GraphicsUnit.Pixel)
+                    End Using
+                    If PB2.Image IsNot Nothing Then PB2.Image.Dispose()
+                    PB2.Image = bmT
+                End Using
             End If
         End If
     End Sub

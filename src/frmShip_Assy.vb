@@ -34,11 +34,12 @@ Public Class frmShip_Assy
 
             loadAssemblies()
         Else
-            ' Only the order counts are compared: more orders appends the new ones, fewer rebuilds
-            ' from LoadList, and an equal count reloads nothing.
-            If soIDs.Count < frmShip_SO.soIDs.Count Then
+            ' New orders are appended, and the rows of removed orders are dropped by rebuilding
+            ' from LoadList, so a swapped order does both.
+            If frmShip_SO.soIDs.Except(soIDs).Any() Then
                 addAssemblies()
-            ElseIf soIDs.Count > frmShip_SO.soIDs.Count Then
+            End If
+            If soIDs.Except(frmShip_SO.soIDs).Any() Then
                 RefreshAssemblies()
             End If
         End If
@@ -86,6 +87,7 @@ Public Class frmShip_Assy
                 row.SubItems.Add(aType(assys(ai, 2), assys(ai, 4)))                 '4.type  
                 row.SubItems.Add(assys(ai, 5))                                      '5.Scanned
                 row.SubItems.Add(assys(ai, 6))                                      '6.Route
+                row.Tag = frmShip_SO.soIDs(i)                                       'the row's order
                 LV1.Items.Add(row)
                 LoadList.Add(row)
                 aTot += CDbl(assys(ai, 1))
@@ -113,6 +115,7 @@ Public Class frmShip_Assy
                     row.SubItems.Add(aType(assys(ai, 2), assys(ai, 4)))                 '4.type  
                     row.SubItems.Add(assys(ai, 5))                                      '5.Scanned
                     row.SubItems.Add(assys(ai, 6))                                      '6.Route
+                    row.Tag = frmShip_SO.soIDs(i)                                       'the row's order
 
                     LV1.Items.Add(row)
                     LoadList.Add(row)
@@ -137,6 +140,7 @@ Public Class frmShip_Assy
         For i = 0 To frmShip_SO.soIDs.Count - 1
             soIDs.Add(frmShip_SO.soIDs(i))
         Next
+        LoadList.RemoveAll(Function(r) Not soIDs.Contains(r.Tag))
 
         For i = 0 To LoadList.Count - 1
             LV1.Items.Add(LoadList(i))
@@ -177,7 +181,8 @@ Public Class frmShip_Assy
             mName = mValue : mNSID = ""
         End If
 
-        ' Every matching row gains one, not only the first; i records that at least one matched.
+        ' One scan is one unit: the first matching row gains one and the search stops; i records
+        ' that a row matched.
         For j = 0 To LV1.Items.Count - 1
             If mNSID <> "" Then
                 If LV1.Items(j).SubItems(3).Text = mNSID Then
@@ -185,6 +190,7 @@ Public Class frmShip_Assy
                         i = 1
                         ' String plus 1 adds numerically, e.g. "2" becomes 3.
                         LV1.Items(j).SubItems(5).Text += 1
+                        Exit For
                     Else
                         MsgBox("Assembly Scanned Complete", vbCritical, "Error")
                         Exit Sub
@@ -195,6 +201,7 @@ Public Class frmShip_Assy
                     If CDbl(LV1.Items(j).SubItems(5).Text) < CDbl(LV1.Items(j).SubItems(1).Text) Then
                         i = 1
                         LV1.Items(j).SubItems(5).Text += 1
+                        Exit For
                     Else
                         MsgBox("Assembly Scanned Complete", vbCritical, "Error")
                         Exit Sub
@@ -296,6 +303,8 @@ Public Class frmShip_Assy
 
         LV1.Items.Clear()
         LV1.Items.AddRange(LoadList.ToArray)
+        ' The rows are shown again through the scan filter.
+        applyFilters()
 
         lastCol = column
     End Sub

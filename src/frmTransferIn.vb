@@ -100,8 +100,8 @@ Public Class frmTransferIn
         If scan = "" Then Exit Sub
 
         Dim fndCnt As Integer: fndCnt = 0
-        ' Pass w compares the scan with column w-1 (Assy, AssyID, TrO, trID). A row whose value
-        ' matches in several columns gains one count per matching pass.
+        ' Pass w compares the scan with column w-1 (Assy, AssyID, TrO, trID). One scan is one unit,
+        ' so only the first matching row that is not yet full gains a count.
         For w As Integer = 1 To 4
 
             For i As Integer = 0 To LV1.Items.Count - 1
@@ -113,7 +113,7 @@ Public Class frmTransferIn
 
                     ' Counts stop at the expected Qty. A scan that matches only rows already full
                     ' leaves fndCnt at 0 and reports not found.
-                    If Val(LV1.Items(i).SubItems(5).Text) < Val(LV1.Items(i).SubItems(4).Text) Then
+                    If fndCnt = 0 AndAlso Val(LV1.Items(i).SubItems(5).Text) < Val(LV1.Items(i).SubItems(4).Text) Then
                         LV1.Items(i).SubItems(5).Text += 1
                         fndCnt += 1
                     End If
@@ -192,8 +192,10 @@ Public Class frmTransferIn
 
             Next
 
-            ' Reloading refreshes the list from the pending in-transit items for the same sites.
+            ' Reloading refreshes the list from the pending in-transit items for the same sites;
+            ' when none are left, the sites are freed for another pair.
             loadDataInLV1()
+            If LV1.Items.Count = 0 Then ClearLV1()
 
         End If
 

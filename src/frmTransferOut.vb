@@ -111,18 +111,17 @@ Public Class frmTransferOut
         If sc = "" Then Exit Sub
 
         Dim f As Integer = 0
-        ' The scan is tried against the first four columns in turn, and every unfinished row that
-        ' matches gets one count. A code shared by several rows counts on each of them.
+        ' The scan is tried against the first four columns in turn. One scan is one unit, so only
+        ' the first unfinished row that matches gets a count, even when several rows share the code.
         For fld = 1 To 4
             For i As Integer = 0 To LV1.Items.Count - 1
                 If (fld = 1 And LV1.Items(i).SubItems(0).Text = sc) Or
                     (fld = 2 And LV1.Items(i).SubItems(1).Text = sc) Or
                     (fld = 3 And LV1.Items(i).SubItems(2).Text = sc) Or
                     (fld = 4 And LV1.Items(i).SubItems(3).Text = sc) Then
-                    ' A row takes at most one scan per code and never goes past its Qty, so f
-                    ' counts rows actually incremented; zero means no match or every matching row
-                    ' is already full.
-                    If Val(LV1.Items(i).SubItems(col.Scan).Text) < Val(LV1.Items(i).SubItems(col.Qty).Text) Then
+                    ' A row never goes past its Qty, so f counts rows actually incremented; zero
+                    ' means no match or every matching row is already full.
+                    If f = 0 AndAlso Val(LV1.Items(i).SubItems(col.Scan).Text) < Val(LV1.Items(i).SubItems(col.Qty).Text) Then
                         ' VB converts the text "2" + 1 to the number 3, then stores it back as the
                         ' text "3".
                         LV1.Items(i).SubItems(col.Scan).Text += 1
@@ -204,8 +203,10 @@ Public Class frmTransferOut
 
         Next i
 
-        ' This rebuilds the list from the database, so every scan count restarts at 0.
+        ' This rebuilds the list from the database, so every scan count restarts at 0. When no
+        ' lines are left, the plant pair is freed for another one.
         loadDataInLV1()
+        If LV1.Items.Count = 0 Then ClearLV1()
 
     End Sub
 

@@ -73,6 +73,8 @@ Public Class frmWOAllocations
         itemlist = wo.itemList
 
         LV1.Items.Clear()
+        ' A work order without item lines has no item list; the form then starts empty.
+        If itemlist Is Nothing Then Exit Sub
 
         For i = 0 To itemlist.item.Count - 1
 

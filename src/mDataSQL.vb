@@ -134,6 +134,7 @@ Module mDataSQL
                             Adp.Fill(dt)
                             LoadArray(dt, mArray)
                         Catch ex As Exception
+                            MessageBox.Show(ex.Message)
                         End Try
                     End Using
                 End Using
@@ -164,6 +165,7 @@ Module mDataSQL
                             Adp.Fill(dt)
                             LoadArray(dt, myValue)
                         Catch ex As Exception
+                            MessageBox.Show(ex.Message)
                         End Try
                     End Using
                 End Using
@@ -212,6 +214,7 @@ Module mDataSQL
                             Adp.Fill(dt)
                             LoadArray(dt, mArray)
                         Catch ex As Exception
+                            MessageBox.Show(ex.Message)
                         End Try
                     End Using
                 End Using
@@ -229,6 +232,7 @@ Module mDataSQL
                             Adp.Fill(dt)
                             LoadArray(dt, myValue)
                         Catch ex As Exception
+                            MessageBox.Show(ex.Message)
                         End Try
                     End Using
                 End Using
@@ -242,6 +246,7 @@ Module mDataSQL
                     con.Open()
                     sqlCmd.ExecuteNonQuery()
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message)
                 End Try
             End Using
         End Using
@@ -410,6 +415,8 @@ Module mDataSQL
     Public Sub dbSession()
         Dim mArray As String() = {}
         ReadQuery("SELECT sessionid2, last_login FROM dbo.tbl_users WHERE user_name = @User", {SqlParam("@User", MyUser(1))}, mArray)
+        ' A failed read has already been reported and leaves the array empty.
+        If mArray.Length = 0 Then Exit Sub
         Dim t As New DateTime
         If SessionID <> CInt(mArray(0)) Then
             If CInt(mArray(0)) = 0 Then

@@ -127,9 +127,10 @@ Module mNetSuite
     End Function
 
     Private Function ComputeNonce() As String
-        Dim rng As RNGCryptoServiceProvider = New RNGCryptoServiceProvider()
         Dim nonce As Byte() = New Byte(19) {}
-        rng.GetBytes(nonce)
+        Using rng As RNGCryptoServiceProvider = New RNGCryptoServiceProvider()
+            rng.GetBytes(nonce)
+        End Using
         ' The nonce is the absolute value of the first four random bytes read as an Int32, a
         ' decimal string of up to 10 digits.
         Return Math.Abs(BitConverter.ToInt32(nonce, 0)).ToString()

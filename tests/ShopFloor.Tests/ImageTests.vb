@@ -26,6 +26,7 @@ Public Class ImageTests
                    Dim main As New frmMain
                    Open(main)
                    Dim f As frmImageReview = Review()
+                   Assert.Contains("*.png", f.openD.Filter.Split("|"c)(1).Split(";"c))
                    Mouse(f.pb1, "OnMouseDown", 10, 20)
                    Mouse(f.pb1, "OnMouseMove", 130, 100)
                    f.pb1.Update()

@@ -69,6 +69,42 @@ Public Class LoginTests
     End Sub
 
     <Fact>
+    Public Sub FailedQueriesAreReported()
+        Harness.Login()
+        Dim serial As String = Nothing
+        Ui.Run(Sub()
+                   Dim row As String() = {}, value As String = Nothing
+                   ExecuteQuery("UPDATE no_such_table SET x = 1")
+                   ReadQuery("SELECT x FROM no_such_table", row)
+                   ReadQuery("SELECT x FROM no_such_table", value)
+                   ' A server that drops every connection, as one going down does.
+                   Dim down As New Net.Sockets.TcpListener(Net.IPAddress.Parse("127.0.0.2"), 1433)
+                   down.Start()
+                   Call New Threading.Thread(Sub()
+                                                 Try
+                                                     Do
+                                                         down.AcceptTcpClient().Close()
+                                                     Loop
+                                                 Catch ex As Exception
+                                                 End Try
+                                             End Sub) With {.IsBackground = True}.Start()
+                   Dim server As Reflection.FieldInfo = GetType(mDataSQL).GetField("serverIP", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+                   Dim ip As Object = server.GetValue(Nothing)
+                   server.SetValue(Nothing, "127.0.0.2")
+                   Try
+                       serial = dbValidSerial("500")
+                       dbSession()
+                   Finally
+                       server.SetValue(Nothing, ip)
+                       down.Stop()
+                   End Try
+               End Sub)
+        Assert.Equal("", serial)
+        Assert.Equal(5, Ui.Messages.Count)
+        Assert.All(Ui.Messages.Take(3), Sub(m) Assert.Contains("no_such_table", m))
+    End Sub
+
+    <Fact>
     Public Sub StandInTranslatesTopAndParameterCase()
         Harness.Login()
         Dim tag As String = "PART" & NextId()

@@ -42,6 +42,23 @@ Public Class NetSuiteTests
     End Sub
 
     <Fact>
+    Public Sub WorkOrderWithoutLinesOpensEmpty()
+        Harness.Login()
+        Dim woId As String = NextId().ToString()
+        PutRecord("workOrder", New WorkOrder With {.internalId = woId, .tranId = "WO" & woId})
+        Dim lines As Integer = -1
+        Ui.Run(Sub()
+                   frmWOAllocations.WO_Nsid = woId
+                   Dim wo As New frmWOAllocations
+                   Open(wo)
+                   lines = wo.LV1.Items.Count
+                   wo.Dispose()
+               End Sub)
+        Assert.Equal(0, lines)
+        Assert.Empty(Ui.Messages)
+    End Sub
+
+    <Fact>
     Public Sub WorkOrderTheStoreLacksIsNothing()
         Dim wo As WorkOrder = New WorkOrder
         Ui.Run(Sub() wo = mNetSuite.GetWorkOrder("999999999"))

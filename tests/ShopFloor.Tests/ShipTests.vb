@@ -45,6 +45,47 @@ Public Class ShipTests
     End Sub
 
     <Fact>
+    Public Sub TruckListFollowsTheOrdersAndTheScanFilter()
+        Harness.Login()
+        Dim views As New List(Of String), bAssy As String = Nothing, cAssy As String = Nothing
+        Ui.Run(Sub()
+                   Dim a As String = AddSalesOrder("07"), b As String = AddSalesOrder("07"), c As String = AddSalesOrder("07")
+                   bAssy = Assemblies(b)(0)
+                   cAssy = Assemblies(c)(0)
+                   Dim f As frmShip_SO = ShipForm("07")
+                   Scan(f.txtScan, a)
+                   Scan(f.txtScan, b)
+                   Dim truck As frmShip_Assy = Global.ShopFloor.My.MyProject.Forms.frmShip_Assy
+                   ' Load runs at each Load Truck, Shown only at the first; the work waits until the dialog is up.
+                   AddHandler truck.Load,
+                       Sub() truck.BeginInvoke(New MethodInvoker(
+                       Sub()
+                           If views.Count = 0 Then
+                               ' Unscanned only, then a scan of a's assembly and a sort by name.
+                               truck.cmbScan.SelectedItem = "No"
+                               Scan(truck.txtScan, Assemblies(a)(0))
+                               GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                   Invoke(truck.LV1, {New ColumnClickEventArgs(2)})
+                           End If
+                           views.Add(String.Join(",", truck.LV1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text)) & " " & truck.lblScn.Text & "/" & truck.lblTot.Text)
+                           truck.btnContinue.PerformClick()
+                       End Sub))
+                   f.btnLoadTruck.PerformClick()
+                   ' a leaves the truck; then b is swapped for c, so the count stays the same.
+                   For Each so As String In {a, b}
+                       If so = b Then Scan(f.txtScan, c)
+                       f.LV1.Items(0).Selected = True
+                       Ui.Answers.Enqueue("Yes")
+                       f.mnuRemove.PerformClick()
+                       f.btnLoadTruck.PerformClick()
+                   Next
+                   f.btnLV1_Clear.PerformClick()
+                   f.Dispose()
+               End Sub)
+        Assert.Equal({bAssy & " 1/2", bAssy & " 0/1", cAssy & " 0/1"}, views.ToArray())
+    End Sub
+
+    <Fact>
     Public Sub UnbuiltFulfilledOrUnknownOrderIsRefused()
         Harness.Login()
         Dim statuses As New List(Of String)

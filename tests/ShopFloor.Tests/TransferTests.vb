@@ -24,6 +24,8 @@ Public Class TransferTests
                    Scan(out.txtScan, names(0))
                    Scan(out.txtScan, IdOf(names(1), "A"))
                    out.btnSubmit.PerformClick()
+                   ' Nothing is left to send, so another plant pair can be chosen.
+                   Assert.True(out.cmbLocation.Enabled AndAlso out.cmbDestination.Enabled)
                    out.Dispose()
                End Sub)
         For Each name As String In names
@@ -44,6 +46,38 @@ Public Class TransferTests
         Assert.Equal("0001", Loc(names(1)))
         Assert.True(HasRecord("itemReceipt", IdOf(names(1), "I")))
         Assert.Null(IdOf(names(0), "I"))
+    End Sub
+
+    ''' <summary>A second transfer order ("T") for the assembly, at the same location as its first.</summary>
+    Private Sub AddTransferOrder(name As String)
+        Exec("INSERT INTO tbl_trans_log (serial, item_code, tran_type, build_at, ship_at, nsid, ns_name, qty, item_type, qty_done, location)
+              SELECT serial, item_code, 'T', build_at, ship_at, nsid + 1, ns_name || 'B', qty, item_type, qty_done, location
+              FROM tbl_trans_log WHERE item_code = @p0 AND tran_type = 'T'", name)
+    End Sub
+
+    <Fact>
+    Public Sub OneScanCountsOneUnitWhenOrdersShareTheAssembly()
+        Harness.Login()
+        Dim ready As String = AddAssembly("01", "03"), inTransit As String = AddAssembly("01", "03")
+        Exec("UPDATE tbl_trans_log SET qty_done = 1, location = '0103' WHERE item_code = @p0 AND tran_type IN ('A', 'T')", inTransit)
+        AddTransferOrder(ready)
+        AddTransferOrder(inTransit)
+        Dim scans As New List(Of String)
+        Ui.Run(Sub()
+                   Build(ready)
+                   Dim out As New frmTransferOut, [in] As New frmTransferIn
+                   Open(out)
+                   Pick(out.cmbLocation, out.cmbDestination, "01", "03")
+                   Scan(out.txtScan, ready)
+                   Open([in])
+                   Pick([in].cmbLocation, [in].cmbDestination, "01", "03")
+                   Scan([in].txtScan, inTransit)
+                   scans.Add(String.Join(",", out.LV1.Items.Cast(Of ListViewItem).Where(Function(i) i.Text = ready).Select(Function(i) i.SubItems(5).Text)))
+                   scans.Add(String.Join(",", [in].LV1.Items.Cast(Of ListViewItem).Where(Function(i) i.Text = inTransit).Select(Function(i) i.SubItems(5).Text)))
+                   out.Dispose()
+                   [in].Dispose()
+               End Sub)
+        Assert.Equal({"1,0", "1,0"}, scans.ToArray())
     End Sub
 
     <Fact>

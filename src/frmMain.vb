@@ -2,7 +2,7 @@ Imports System.ComponentModel
 
 Public Class frmMain
 
-    Private Sub frmTasks_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
         btnTest.Visible = ProgrammerMe()
 
@@ -42,7 +42,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub frmTasks_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
+    Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
 
         dbLogout()
 

@@ -154,7 +154,7 @@ Public Class frmShip_Assy
         lblScn.Text = aScn
     End Sub
 
-    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles txtScan.TextChanged
+    Private Sub txtScan_TextChanged(sender As Object, e As EventArgs) Handles txtScan.TextChanged
         ' txtScan is multiline so the scanner's Enter arrives as a newline; clearing the text
         ' fires this again without a newline, so nothing repeats.
         If InStr(txtScan.Text, vbLf) > 0 Then
@@ -252,7 +252,7 @@ Public Class frmShip_Assy
         txtScan.Focus()
     End Sub
 
-    Private Sub listView1_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles LV1.ColumnClick
+    Private Sub LV1_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles LV1.ColumnClick
         sortColumn(e.Column, True)
         txtScan.Focus()
     End Sub

@@ -154,7 +154,7 @@ Public Class frmTransferIn
 
     End Function
 
-    Private Sub btnLV1_Clear_Click_1(sender As Object, e As EventArgs) Handles btnLV1_Clear.Click
+    Private Sub btnLV1_Clear_Click(sender As Object, e As EventArgs) Handles btnLV1_Clear.Click
         If LV1.Items.Count > 0 Then
             If MsgBox("Are you sure you want to remove all items from work list?", MsgBoxStyle.YesNo, "Clear List!") = MsgBoxResult.Yes Then
                 ClearLV1()

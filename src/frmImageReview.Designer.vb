@@ -33,7 +33,7 @@ Partial Class frmImageReview
         Me.bRL = New System.Windows.Forms.Button()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Button1 = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.btnUpload = New System.Windows.Forms.Button()
         Me.TextBox1 = New System.Windows.Forms.TextBox()
         CType(Me.pb1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PB2, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -134,14 +134,14 @@ Partial Class frmImageReview
         Me.Button1.Text = "Button1"
         Me.Button1.UseVisualStyleBackColor = True
         '
-        'Button2
+        'btnUpload
         '
-        Me.Button2.Location = New System.Drawing.Point(565, 686)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(92, 30)
-        Me.Button2.TabIndex = 10
-        Me.Button2.Text = "Upload"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.btnUpload.Location = New System.Drawing.Point(565, 686)
+        Me.btnUpload.Name = "btnUpload"
+        Me.btnUpload.Size = New System.Drawing.Size(92, 30)
+        Me.btnUpload.TabIndex = 10
+        Me.btnUpload.Text = "Upload"
+        Me.btnUpload.UseVisualStyleBackColor = True
         '
         'TextBox1
         '
@@ -157,7 +157,7 @@ Partial Class frmImageReview
         Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.ClientSize = New System.Drawing.Size(1188, 738)
         Me.Controls.Add(Me.TextBox1)
-        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.btnUpload)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.bRR)
@@ -189,7 +189,7 @@ Partial Class frmImageReview
     Friend WithEvents bRL As System.Windows.Forms.Button
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents btnUpload As System.Windows.Forms.Button
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
 
 End Class

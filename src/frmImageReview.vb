@@ -130,7 +130,7 @@ Public Class frmImageReview
         Return rect
     End Function
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub btnUpload_Click(sender As Object, e As EventArgs) Handles btnUpload.Click
         Dim img As Image = If(PB2.Image, pb1.Image)
         If img Is Nothing Then Return
 

@@ -2,7 +2,7 @@ Public Class frmLogin
 
     Private Sub btnLogin_Click(sender As Object, e As EventArgs) Handles btnLogin.Click
         MyUser = dbValidLogin(txtUser.Text, txtPassword.Text)
-        If MyUser.Length = 0 OrElse MyUser(0) Is Nothing Then
+        If MyUser.Length = 0 OrElse MyUser(UserData.Number) Is Nothing Then
             MsgBox("Invalid user name or password", MsgBoxStyle.Critical, "Login")
             Exit Sub
         End If

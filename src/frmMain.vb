@@ -30,13 +30,13 @@ Public Class frmMain
         btnUnBuild.Enabled = RoleIsAdmin()
         btnUnShip.Enabled = RoleIsAdmin()
 
-        ' For these roles each button is enabled only when its MyUser column equals 1.0; column 9
-        ' controls both transfer buttons. Other roles keep the designer default.
+        ' For these roles each button is enabled only when its MyUser column equals 1.0; the transfer
+        ' column controls both transfer buttons. Other roles keep the designer default.
         If RoleIsProduction() Or RoleIsEmployee() Then
-            btnBuild.Enabled = MyUser(8) = 1.0
-            btnTransferOut.Enabled = MyUser(9) = 1.0
-            btnReceiveIn.Enabled = MyUser(9) = 1.0
-            btnShip.Enabled = MyUser(10) = 1.0
+            btnBuild.Enabled = MyUser(UserData.build) = 1.0
+            btnTransferOut.Enabled = MyUser(UserData.transfer) = 1.0
+            btnReceiveIn.Enabled = MyUser(UserData.transfer) = 1.0
+            btnShip.Enabled = MyUser(UserData.ship) = 1.0
         End If
 
 

@@ -297,7 +297,7 @@ Module mDataSQL
         Return UserRole.undefined
     End Function
     Public Function RoleIsDisabled() As Boolean
-        If MyUser(4) = UserRole.Disabled Then Return True
+        If MyUser(UserData.Role) = UserRole.Disabled Then Return True
         Return False
     End Function
     Public Function RoleIsDisabled(RoleName As String) As Boolean
@@ -305,25 +305,25 @@ Module mDataSQL
         Return False
     End Function
     Public Function RoleIsAdmin() As Boolean
-        If MyUser(4) = UserRole.Admin Then Return True
+        If MyUser(UserData.Role) = UserRole.Admin Then Return True
         Return False
     End Function
 
 
     Public Function RoleIsEmployee() As Boolean
-        If MyUser(4) = UserRole.Employee Then Return True
+        If MyUser(UserData.Role) = UserRole.Employee Then Return True
         Return False
     End Function
     Public Function RoleIsProduction() As Boolean
-        If MyUser(4) = UserRole.Production Then Return True
+        If MyUser(UserData.Role) = UserRole.Production Then Return True
         Return False
     End Function
 
 
     Public Function RoleIsInhouse() As Boolean
-        If MyUser(4) = UserRole.Admin Then Return True
-        If MyUser(4) = UserRole.Production Then Return True
-        If MyUser(4) = UserRole.Employee Then Return True
+        If MyUser(UserData.Role) = UserRole.Admin Then Return True
+        If MyUser(UserData.Role) = UserRole.Production Then Return True
+        If MyUser(UserData.Role) = UserRole.Employee Then Return True
         Return False
     End Function
 
@@ -335,15 +335,15 @@ Module mDataSQL
         Return False
     End Function
     Public Function ProgrammerMe() As Boolean ' users with programming ability  to override other persons records
-        If MyUser(1).ToLower = "devuser1" Then Return True
-        If MyUser(1).ToLower = "devuser2" And Dev Then Return True
+        If MyUser(UserData.UserId).ToLower = "devuser1" Then Return True
+        If MyUser(UserData.UserId).ToLower = "devuser2" And Dev Then Return True
         Return False
     End Function
     Public Function Programmer() As Boolean ' users with programming ability  to override other persons records
-        If MyUser(1).ToLower = "devuser1" Then Return True
-        If MyUser(1).ToLower = "devuser2" And Dev Then Return True
-        If MyUser(1).ToLower = "devuser3" Then Return True
-        If MyUser(1).ToLower = "devuser4" Then Return True
+        If MyUser(UserData.UserId).ToLower = "devuser1" Then Return True
+        If MyUser(UserData.UserId).ToLower = "devuser2" And Dev Then Return True
+        If MyUser(UserData.UserId).ToLower = "devuser3" Then Return True
+        If MyUser(UserData.UserId).ToLower = "devuser4" Then Return True
         Return False
     End Function
 
@@ -394,7 +394,7 @@ Module mDataSQL
                 Cmd.Parameters.AddWithValue("@Sesh", setSessionId) 'session Id
                 Cmd.Parameters.AddWithValue("@Pcid", setPcID)  'ComputerID
                 Cmd.Parameters.AddWithValue("@ver", version)
-                Cmd.Parameters.AddWithValue("@User", MyUser(1))  'sql Protection
+                Cmd.Parameters.AddWithValue("@User", MyUser(UserData.UserId))  'sql Protection
                 Cmd.ExecuteNonQuery()
             End Using
         End Using
@@ -405,7 +405,7 @@ Module mDataSQL
 
             Using Cmd As New SqlCommand("UPDATE dbo.tbl_users SET sessionid2 = @Sesh WHERE user_name = @User", conn)
                 Cmd.Parameters.AddWithValue("@Sesh", 0) 'session Id
-                Cmd.Parameters.AddWithValue("@User", MyUser(1))  'sql Protection
+                Cmd.Parameters.AddWithValue("@User", MyUser(UserData.UserId))  'sql Protection
                 Cmd.ExecuteNonQuery()
             End Using
         End Using
@@ -414,7 +414,7 @@ Module mDataSQL
 
     Public Sub dbSession()
         Dim mArray As String() = {}
-        ReadQuery("SELECT sessionid2, last_login FROM dbo.tbl_users WHERE user_name = @User", {SqlParam("@User", MyUser(1))}, mArray)
+        ReadQuery("SELECT sessionid2, last_login FROM dbo.tbl_users WHERE user_name = @User", {SqlParam("@User", MyUser(UserData.UserId))}, mArray)
         ' A failed read has already been reported and leaves the array empty.
         If mArray.Length = 0 Then Exit Sub
         Dim t As New DateTime
@@ -775,7 +775,7 @@ Module mDataSQL
                 Cmd.Parameters.AddWithValue("@NsName", nsName)
                 Cmd.Parameters.AddWithValue("@qty", qty)
                 Cmd.Parameters.AddWithValue("@itmTyp", itmTyp)
-                Cmd.Parameters.AddWithValue("@user_name", MyUser(3))
+                Cmd.Parameters.AddWithValue("@user_name", MyUser(UserData.FullName))
                 Cmd.ExecuteNonQuery()
             End Using
         End Using

@@ -150,7 +150,7 @@ Module mGlobal
                 Next
                 sw.WriteLine("")
                 sw.WriteLine("")
-                sw.WriteLine("Created By:," & MyUser(3) & "," & Now)
+                sw.WriteLine("Created By:," & MyUser(UserData.FullName) & "," & Now)
             End Using
             If open Then System.Diagnostics.Process.Start(fname)
         Catch ex As Exception

@@ -346,8 +346,8 @@ Module mNetSuite
         Dim myRec As RecordRef
 
         ' Only row 0 of wo is read: column 0 the key, 6 the number, and 3, 4 and 9 go to the log.
-        Dim so As String = wo(0, 0)
-        Dim woNo As String = wo(0, 6)
+        Dim serial As String = wo(0, Trn.serial)
+        Dim woNo As String = wo(0, Trn.nsname)
         Dim NsID As String
 
         ' assign information to build
@@ -371,12 +371,12 @@ Module mNetSuite
             NsID = myRec.internalId
             Dim newBuild As String = GetBuild(NsID)
             ' "B" is the type code DeleteTransaction later maps back to an assembly build.
-            logTransaction(so, assyName, "B", wo(0, 3), wo(0, 4), NsID, newBuild, qty, wo(0, 9))
+            logTransaction(serial, assyName, "B", wo(0, Trn.buildAt), wo(0, Trn.shipAt), NsID, newBuild, qty, wo(0, Trn.itmTyp))
             dbUpdateTransaction(assy_NsID, loc, qty)
             dbUpdateTransaction(WO_NsID, loc, qty)
             dbUpdateTransaction(NsID, loc, qty)
         Else
-            MsgBox(GetStatusDetails(response.status, so), MsgBoxStyle.Critical)
+            MsgBox(GetStatusDetails(response.status, serial), MsgBoxStyle.Critical)
         End If
     End Sub
 
@@ -385,8 +385,8 @@ Module mNetSuite
         Dim myFulfill As New ItemFulfillment
         Dim myRec As RecordRef
 
-        Dim so As String = tr(0, 0)
-        Dim TO_No As String = tr(0, 6)
+        Dim serial As String = tr(0, Trn.serial)
+        Dim TO_No As String = tr(0, Trn.nsname)
 
         ' assign information to Fulfillment
         ' assign subsidiary
@@ -404,13 +404,13 @@ Module mNetSuite
             myRec = response.baseRef
             Dim NsID As String = myRec.internalId
             Dim newFulfill As String = GetFulfillment(NsID)
-            logTransaction(so, assyName, "O", tr(0, 3), tr(0, 4), NsID, newFulfill, qty, tr(0, 9))
+            logTransaction(serial, assyName, "O", tr(0, Trn.buildAt), tr(0, Trn.shipAt), NsID, newFulfill, qty, tr(0, Trn.itmTyp))
             ' Unlike a build, the assembly is updated here with a quantity of 0.
             dbUpdateTransaction(assy_NsID, loc, 0)
             dbUpdateTransaction(TO_NsID, loc, qty)
             dbUpdateTransaction(NsID, loc, qty)
         Else
-            MsgBox(GetStatusDetails(response.status, so), MsgBoxStyle.Critical)
+            MsgBox(GetStatusDetails(response.status, serial), MsgBoxStyle.Critical)
         End If
     End Sub
 
@@ -419,8 +419,8 @@ Module mNetSuite
         Dim myReceipt As New ItemReceipt
         Dim myRec As RecordRef
 
-        Dim so As String = tr(0, 0)
-        Dim TO_No As String = tr(0, 6)
+        Dim serial As String = tr(0, Trn.serial)
+        Dim TO_No As String = tr(0, Trn.nsname)
 
         ' assign information to Receipt
         ' assign subsidiary
@@ -439,12 +439,12 @@ Module mNetSuite
             Dim NsID As String = myRec.internalId
             Dim newReceipt As String = GetItemReceipt(NsID)
             ' "I" maps back to an item receipt in DeleteTransaction.
-            logTransaction(so, assyName, "I", tr(0, 3), tr(0, 4), NsID, newReceipt, qty, tr(0, 9))
+            logTransaction(serial, assyName, "I", tr(0, Trn.buildAt), tr(0, Trn.shipAt), NsID, newReceipt, qty, tr(0, Trn.itmTyp))
             dbUpdateTransaction(assy_NsID, loc, 0)
             dbUpdateTransaction(TO_NsID, loc, 0)
             dbUpdateTransaction(NsID, loc, qty)
         Else
-            MsgBox(GetStatusDetails(response.status, so), MsgBoxStyle.Critical)
+            MsgBox(GetStatusDetails(response.status, serial), MsgBoxStyle.Critical)
         End If
     End Sub
 
@@ -454,11 +454,11 @@ Module mNetSuite
         Dim myFulfill As New ItemFulfillment
         Dim myRec As RecordRef
 
-        Dim soKey As String = SO(0, 0)
-        Dim SO_No As String = SO(0, 6)
+        Dim soKey As String = SO(0, Trn.serial)
+        Dim SO_No As String = SO(0, Trn.nsname)
 
         ' The fulfilled quantity is taken from column 8 of row 0.
-        Dim qty As String = SO(0, 8)
+        Dim qty As String = SO(0, Trn.qty)
 
         ' assign information to Fulfillment
         ' assign subsidiary
@@ -477,7 +477,7 @@ Module mNetSuite
             Dim NsID As String = myRec.internalId
             Dim newFulfill As String = GetFulfillment(NsID)
             ' The sales order number takes the place of the assembly name in the log.
-            logTransaction(soKey, SO_No, "F", SO(0, 3), SO(0, 4), NsID, newFulfill, qty, SO(0, 9))
+            logTransaction(soKey, SO_No, "F", SO(0, Trn.buildAt), SO(0, Trn.shipAt), NsID, newFulfill, qty, SO(0, Trn.itmTyp))
             dbUpdateTransaction(so_NsID, loc, qty)
             dbUpdateTransaction(NsID, loc, qty)
         Else

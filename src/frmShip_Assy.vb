@@ -145,8 +145,8 @@ Public Class frmShip_Assy
         For i = 0 To LoadList.Count - 1
             LV1.Items.Add(LoadList(i))
             ' Totals are recomputed from column 1 (qty) and column 5 (scanned count).
-            aTot += LoadList(i).SubItems(1).Text
-            aScn += LoadList(i).SubItems(5).Text
+            aTot += LoadList(i).SubItems(Col.qty).Text
+            aScn += LoadList(i).SubItems(Col.AssyScan).Text
         Next
         applyFilters()
         sortColumn(lastCol, False)
@@ -185,11 +185,11 @@ Public Class frmShip_Assy
         ' that a row matched.
         For j = 0 To LV1.Items.Count - 1
             If mNSID <> "" Then
-                If LV1.Items(j).SubItems(3).Text = mNSID Then
-                    If CDbl(LV1.Items(j).SubItems(5).Text) < CDbl(LV1.Items(j).SubItems(1).Text) Then
+                If LV1.Items(j).SubItems(Col.AssyNum).Text = mNSID Then
+                    If CDbl(LV1.Items(j).SubItems(Col.AssyScan).Text) < CDbl(LV1.Items(j).SubItems(Col.qty).Text) Then
                         i = 1
                         ' String plus 1 adds numerically, e.g. "2" becomes 3.
-                        LV1.Items(j).SubItems(5).Text += 1
+                        LV1.Items(j).SubItems(Col.AssyScan).Text += 1
                         Exit For
                     Else
                         MsgBox("Assembly Scanned Complete", vbCritical, "Error")
@@ -197,10 +197,10 @@ Public Class frmShip_Assy
                     End If
                 End If
             ElseIf mName <> "" Then
-                If LV1.Items(j).SubItems(2).Text = mName Then
-                    If CDbl(LV1.Items(j).SubItems(5).Text) < CDbl(LV1.Items(j).SubItems(1).Text) Then
+                If LV1.Items(j).SubItems(Col.AssyName).Text = mName Then
+                    If CDbl(LV1.Items(j).SubItems(Col.AssyScan).Text) < CDbl(LV1.Items(j).SubItems(Col.qty).Text) Then
                         i = 1
-                        LV1.Items(j).SubItems(5).Text += 1
+                        LV1.Items(j).SubItems(Col.AssyScan).Text += 1
                         Exit For
                     Else
                         MsgBox("Assembly Scanned Complete", vbCritical, "Error")

@@ -106,15 +106,15 @@ Public Class frmTransferIn
 
             For i As Integer = 0 To LV1.Items.Count - 1
 
-                If (w = 1 And LV1.Items(i).SubItems(0).Text = scan) _
-                    Or (w = 2 And LV1.Items(i).SubItems(1).Text = scan) _
-                    Or (w = 3 And LV1.Items(i).SubItems(2).Text = scan) _
-                    Or (w = 4 And LV1.Items(i).SubItems(3).Text = scan) Then
+                If (w = 1 And LV1.Items(i).SubItems(col.Assy).Text = scan) _
+                    Or (w = 2 And LV1.Items(i).SubItems(col.AssyID).Text = scan) _
+                    Or (w = 3 And LV1.Items(i).SubItems(col.TrO).Text = scan) _
+                    Or (w = 4 And LV1.Items(i).SubItems(col.trID).Text = scan) Then
 
                     ' Counts stop at the expected Qty. A scan that matches only rows already full
                     ' leaves fndCnt at 0 and reports not found.
-                    If fndCnt = 0 AndAlso Val(LV1.Items(i).SubItems(5).Text) < Val(LV1.Items(i).SubItems(4).Text) Then
-                        LV1.Items(i).SubItems(5).Text += 1
+                    If fndCnt = 0 AndAlso Val(LV1.Items(i).SubItems(col.Scan).Text) < Val(LV1.Items(i).SubItems(col.Qty).Text) Then
+                        LV1.Items(i).SubItems(col.Scan).Text += 1
                         fndCnt += 1
                     End If
                 End If

@@ -115,10 +115,10 @@ Public Class frmTransferOut
         ' the first unfinished row that matches gets a count, even when several rows share the code.
         For fld = 1 To 4
             For i As Integer = 0 To LV1.Items.Count - 1
-                If (fld = 1 And LV1.Items(i).SubItems(0).Text = sc) Or
-                    (fld = 2 And LV1.Items(i).SubItems(1).Text = sc) Or
-                    (fld = 3 And LV1.Items(i).SubItems(2).Text = sc) Or
-                    (fld = 4 And LV1.Items(i).SubItems(3).Text = sc) Then
+                If (fld = 1 And LV1.Items(i).SubItems(col.Assy).Text = sc) Or
+                    (fld = 2 And LV1.Items(i).SubItems(col.AssyID).Text = sc) Or
+                    (fld = 3 And LV1.Items(i).SubItems(col.TrO).Text = sc) Or
+                    (fld = 4 And LV1.Items(i).SubItems(col.trID).Text = sc) Then
                     ' A row never goes past its Qty, so f counts rows actually incremented; zero
                     ' means no match or every matching row is already full.
                     If f = 0 AndAlso Val(LV1.Items(i).SubItems(col.Scan).Text) < Val(LV1.Items(i).SubItems(col.Qty).Text) Then
@@ -147,10 +147,10 @@ Public Class frmTransferOut
         For i As Integer = 0 To LV1.Items.Count - 1
             ' A line is acceptable only at 0 or fully scanned. With Qty 3/Scan 0 and Qty 2/Scan 2
             ' this returns True, but Qty 3/Scan 1 returns False.
-            If CDbl(LV1.Items(i).SubItems(5).Text) > 0 AndAlso Val(LV1.Items(i).SubItems(4).Text) > Val(LV1.Items(i).SubItems(5).Text) Then 'need to finish scanning all in this entry
+            If CDbl(LV1.Items(i).SubItems(col.Scan).Text) > 0 AndAlso Val(LV1.Items(i).SubItems(col.Qty).Text) > Val(LV1.Items(i).SubItems(col.Scan).Text) Then 'need to finish scanning all in this entry
                 Return False
             Else
-                total += CDbl(LV1.Items(i).SubItems(5).Text)
+                total += CDbl(LV1.Items(i).SubItems(col.Scan).Text)
             End If
         Next i
 
@@ -178,7 +178,7 @@ Public Class frmTransferOut
 
             ' Only complete lines are sent; lines left at 0 are skipped.
             If LV1.Items(i).SubItems(col.Scan).Text = LV1.Items(i).SubItems(col.Qty).Text Then
-                Dim recs(,) As String = dbGetTransferOrder(LV1.Items(i).SubItems(0).Text, Me.loc())
+                Dim recs(,) As String = dbGetTransferOrder(LV1.Items(i).SubItems(col.Assy).Text, Me.loc())
                 Dim assy As String = LV1.Items(i).SubItems(col.Assy).Text
                 Dim a_nsid As String = LV1.Items(i).SubItems(col.AssyID).Text
                 Dim l As String = LV1.Items(i).SubItems(col.trID).Text

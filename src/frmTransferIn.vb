@@ -59,7 +59,7 @@ Public Class frmTransferIn
             item.SubItems.Add(ld(i, 2))
             item.SubItems.Add(ld(i, 3))
             item.SubItems.Add(ld(i, 4))
-            item.SubItems.Add(CStr(0))
+            item.SubItems.Add(0)
             LV1.Items.Add(item)
 
         Next
@@ -99,7 +99,7 @@ Public Class frmTransferIn
 
         If scan = "" Then Exit Sub
 
-        Dim fndCnt As Integer: fndCnt = 0
+        Dim fndCnt As Integer = 0
         ' Pass w compares the scan with column w-1 (Assy, AssyID, TrO, trID). One scan is one unit,
         ' so only the first matching row that is not yet full gains a count.
         For w As Integer = 1 To 4
@@ -247,7 +247,7 @@ Public Class frmTransferIn
     Private Sub frm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         If LV1.Items.Count > 0 Then
             MsgBox("Clear items list to close." + vbCrLf + "Any work not complete will be lost", , "Closing!")
-            e.Cancel = 1
+            e.Cancel = True
         End If
 
         ' The location is saved even when closing is cancelled.

@@ -68,9 +68,7 @@ Public Class frmWOAllocations
     '****************************************
     Private Sub load_WO_Items()
 
-        Dim itemlist As New com.netsuite.webservices.WorkOrderItemList
-
-        itemlist = wo.itemList
+        Dim itemlist As com.netsuite.webservices.WorkOrderItemList = wo.itemList
 
         LV1.Items.Clear()
         ' A work order without item lines has no item list; the form then starts empty.

@@ -50,7 +50,6 @@ Module mNetSuite
             '1 check for valid account
             myService = New DataCenterAwareNetSuiteService(DataCollection(nsServer & ".acct"))
             myService.Timeout = 7200000  ' 2 hours
-            Dim url As Uri = New Uri("https://webservices.netsuite.com")
             myService.CookieContainer = New CookieContainer()
             Cursor.Current = Cursors.Default
         Catch ex As Exception
@@ -153,10 +152,10 @@ Module mNetSuite
 
         ' Any non-ASCII character in an id or secret is encoded as "?", which changes the
         ' signature.
-        Dim encoding As Object = New ASCIIEncoding()
+        Dim encoding As New ASCIIEncoding()
         Dim key As Byte() = encoding.GetBytes(keyString)
         Dim baseStringBytes As Byte() = encoding.GetBytes(baseString)
-        Using hmacSha256 As Object = New HMACSHA256(key)
+        Using hmacSha256 As New HMACSHA256(key)
             signature = Convert.ToBase64String(hmacSha256.ComputeHash(baseStringBytes))
         End Using
 
@@ -332,7 +331,6 @@ Module mNetSuite
         closeStatus()
         If response.status.isSuccess Then
             myRec = response.baseRef
-            Dim record As String = myRec.internalId
             Return
         Else
             MsgBox(GetStatusDetails(response.status, ""), MsgBoxStyle.Critical)
@@ -491,8 +489,7 @@ Module mNetSuite
         Dim delRecType As RecordType = RecordType.itemFulfillment
         If TransType = "B" Then delRecType = RecordType.assemblyBuild
         If TransType = "I" Then delRecType = RecordType.itemReceipt
-        Dim nsRec As New RecordRef
-        nsRec = refRecord(NSID, delRecType)
+        Dim nsRec As RecordRef = refRecord(NSID, delRecType)
 
         Dim delReason As New DeletionReason
         delReason.deletionReasonCode = refRecord("0")
